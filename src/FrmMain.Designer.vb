@@ -76,7 +76,7 @@ Partial Class FrmMain
         'MnuVer
         '
         Me.MnuVer.Index = 3
-        Me.MnuVer.Text = "パージョン"
+        Me.MnuVer.Text = "バージョン"
         '
         'MnuEnd
         '
@@ -127,6 +127,9 @@ Partial Class FrmMain
         Me.Controls.Add(Me.PicRocket)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "FrmMain"
+        ' The form has no taskbar button; it is reached through the tray icon or its own
+        ' context menu.
+        Me.ShowInTaskbar = False
         Me.ResumeLayout(False)
 
     End Sub

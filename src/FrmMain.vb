@@ -306,9 +306,6 @@ Public Class FrmMain
             Else
                 .StartPosition = System.Windows.Forms.FormStartPosition.WindowsDefaultLocation
             End If
-            ' The form has no taskbar button; it is reached through the tray icon or its own
-            ' context menu.
-            .ShowInTaskbar = False
             If gIni.title_bar <> 0 Then
                 .ControlBox = True      'フォームのタイトルバーを表示する
                 .Text = gc_TitleText
@@ -697,6 +694,8 @@ Public Class FrmMain
         End If
         sbIniExecLoad(frmInit.lstInit)
         frmInit.ShowDialog(Me)
+        ' Under Mono a dialog that ends by hiding itself leaves its owner disabled.
+        Me.Enabled = True
         If frmInit.gOk = True Then
             ' Val gives 0 for non-numeric text.
             gIni.rocket_qty_col = CInt(Val(frmInit.TxtCol.Text))
@@ -734,6 +733,8 @@ Public Class FrmMain
             sbImgSet(frmRocket.picIcon.Image, gRocket.img, frmRocket.picIcon.Width, frmRocket.picIcon.Height)
         End If
         frmRocket.ShowDialog(Me)
+        ' Under Mono a dialog that ends by hiding itself leaves its owner disabled.
+        Me.Enabled = True
         If frmRocket.gOk = True Then
             gRocket.title = frmRocket.TxtTitle.Text
             ' Only the first list entry is used as the program.
