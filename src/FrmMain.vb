@@ -668,6 +668,8 @@ Public Class FrmMain
 
     Private Sub MnuTrayExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuTrayExit.Click
         sbIniFileWrite()
+        ' Under Mono a tray icon still shown when End runs makes the process fail as it ends.
+        NotifyIcon1.Visible = False
         End
     End Sub
 

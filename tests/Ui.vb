@@ -16,6 +16,8 @@ Module Ui
     Private ReadOnly Steps As New Queue(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private WithEvents Ticker As Windows.Forms.Timer
     Private UiThread As Thread
+    Private Failed As Exception
+    Private Unexpected As String
 
     Public Sub Run(body As Action)
         SyncLock Work
@@ -29,15 +31,19 @@ Module Ui
                 UiThread.Start()
             End If
         End SyncLock
-        Dim failure As Exception = Nothing
         Using done As New ManualResetEventSlim()
             Work.Add(Sub()
                          Try
+                             If Ticker Is Nothing Then Ticker = New Windows.Forms.Timer() With {.Interval = 50}
+                             Ticker.Start()
                              body()
+                             If Unexpected IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Unexpected message: " & Unexpected)
                          Catch ex As Exception
-                             failure = ex
+                             If Failed Is Nothing Then Failed = ex
                          Finally
+                             Ticker.Stop()
                              Steps.Clear()
+                             Unexpected = Nothing
                              For Each f In Application.OpenForms.Cast(Of Form).ToList()
                                  f.Dispose()
                              Next
@@ -46,6 +52,7 @@ Module Ui
                      End Sub)
             done.Wait()
         End Using
+        Dim failure = Interlocked.Exchange(Failed, Nothing)
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
@@ -72,6 +79,10 @@ Module Ui
         f.Show()
         Application.DoEvents()
         Return f
+    End Function
+
+    Public Function IniText(ParamArray lines() As String) As String
+        Return String.Join(vbLf, lines) & vbLf
     End Function
 
     Public Function Ini() As String
@@ -109,9 +120,9 @@ Module Ui
     ''' <summary>Closes the next message box; the function returned gives its text.</summary>
     Public Function Message() As Func(Of String)
         Dim text As String = Nothing
-        Enqueue(Function(f) f IsNot Nothing AndAlso f.GetType().Name = "MessageBoxForm",
+        Enqueue(Function(f) f.GetType().Name = "MessageBoxForm",
                 Sub(f)
-                    text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                    text = TextOf(f)
                     f.Close()
                 End Sub)
         Return Function() text
@@ -119,16 +130,35 @@ Module Ui
 
     Private Sub Enqueue(fits As Func(Of Form, Boolean), act As Action(Of Form))
         Steps.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(fits, act))
-        If Ticker Is Nothing Then Ticker = New Windows.Forms.Timer() With {.Interval = 50}
-        Ticker.Start()
     End Sub
 
+    ''' <summary>
+    ''' Runs the next step once its form is on top, through the message loop so that the step may
+    ''' open modal forms of its own. A message box that no step expects fails the test.
+    ''' </summary>
     Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
-        If Steps.Count = 0 Then Return
         Dim top = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso Not TypeOf f Is FrmMain)
-        If Not Steps.Peek().Key.Invoke(top) Then Return
-        Steps.Dequeue().Value.Invoke(top)
+        If top Is Nothing Then Return
+        If Steps.Count = 0 Then
+            If top.GetType().Name <> "MessageBoxForm" Then Return
+            Unexpected = TextOf(top)
+            top.Close()
+        ElseIf Steps.Peek().Key.Invoke(top) Then
+            Dim act = Steps.Dequeue().Value
+            top.BeginInvoke(Sub()
+                                Try
+                                    act(top)
+                                Catch ex As Exception
+                                    If Failed Is Nothing Then Failed = ex
+                                    top.Close()
+                                End Try
+                            End Sub)
+        End If
     End Sub
+
+    Private Function TextOf(box As Form) As String
+        Return CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+    End Function
 
     ''' <summary>Raises a control's own protected On... method, as the window system does.</summary>
     Public Sub Raise(c As Control, method As String, e As EventArgs)
