@@ -7,8 +7,7 @@ Imports System.IO
 ''' </summary>
 Public Class ExitTest
     Private Shared Function Launch(ini As String) As Process
-        Dim dir = Ui.NewFolder()
-        File.WriteAllText(Path.Combine(dir, "UsbRocket.ini"), ini)
+        Dim dir = Ui.LauncherFolder(ini)
         Dim p = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UsbLocket.exe") & """") With {.WorkingDirectory = dir, .UseShellExecute = False})
         Xdo("search --sync --onlyvisible --name ^UsbRocket$")
         Threading.Thread.Sleep(1000)

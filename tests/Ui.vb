@@ -68,9 +68,14 @@ Module Ui
     ''' start from that folder does.
     ''' </summary>
     Public Function Start(ini As String) As FrmMain
+        Return StartAgain(LauncherFolder(ini))
+    End Function
+
+    ''' <summary>A new folder for a launcher, holding the given UsbRocket.ini.</summary>
+    Public Function LauncherFolder(ini As String) As String
         Dim dir = NewFolder(LauncherRoot)
         File.WriteAllText(Path.Combine(dir, "UsbRocket.ini"), ini)
-        Return StartAgain(dir)
+        Return dir
     End Function
 
     Public Function StartAgain(dir As String) As FrmMain
