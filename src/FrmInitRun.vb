@@ -32,13 +32,14 @@ Public Class FrmInitRun
     Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
         ' Cleared first so any rejected input leaves gOk False.
         gOk = False
-        ' Val gives 0 for empty or non-numeric text, so such input is refused.
-        If Val(TxtCol.Text) = 0 Then
+        ' Val gives 0 for empty or non-numeric text, so such input is refused, as is anything that
+        ' would not make at least one button.
+        If Val(TxtCol.Text) < 1 Then
             MessageBox.Show("カラム(1-5)が範囲を超えています。再度入力してください。", "チェック")
             Return
         End If
 
-        If Val(TxtRow.Text) = 0 Then
+        If Val(TxtRow.Text) < 1 Then
             MessageBox.Show("行が範囲(1-5)を超えています。再度入力してください。", "チェック")
             Return
         End If

@@ -196,7 +196,8 @@ Public Class FrmMain
         Dim s As String
         Dim strRet As New System.Text.StringBuilder(255)
 
-        ' An empty list is stored as an empty prog0, which ends the reading loops at once.
+        ' An empty entry after the last one ends the reading loops, so entries left from a longer
+        ' list are not run; an empty list is stored as an empty prog0.
         If pLst.Items.Count = 0 Then
             ret = WritePrivateProfileString("Init", "prog0", "", gIni.current_dir + "\" + gc_inifile)
         Else
@@ -204,6 +205,7 @@ Public Class FrmMain
                 s = CStr(pLst.Items.Item(i))
                 ret = WritePrivateProfileString("Init", "prog" + CStr(i), s, gIni.current_dir + "\" + gc_inifile)
             Next
+            ret = WritePrivateProfileString("Init", "prog" + CStr(i), "", gIni.current_dir + "\" + gc_inifile)
         End If
     End Sub
 
@@ -295,6 +297,7 @@ Public Class FrmMain
             '既に同じアプリケーションが起動しているとみなし、終了する。
             MessageBox.Show("すでに実行済みです", "起動")
             Application.Exit()
+            Exit Sub
         End If
         sbIniFileLoad()
 
@@ -380,7 +383,6 @@ Public Class FrmMain
         uImg = New System.Drawing.Bitmap(sImg)
         w = uImg.Width
         h = uImg.Height
-        uImg.Dispose()
         ' Scales so the longer side equals the button height and the other side keeps the aspect
         ' ratio; a 64x32 image on a 40-pixel button gives 40x20. Both inner branches compute the
         ' same value.
@@ -409,17 +411,20 @@ Public Class FrmMain
         ' With no title the image fills the button at 98%. With a title it shrinks to iconRatio
         ' percent and sits at the left, leaving room for the right-aligned text. The 40x20 example
         ' becomes 39x20 without a title, or 24x12 at the default ratio of 60.
+        ' The previous image and the loaded file are released, as this runs on every resize.
+        If poBtn.Image IsNot Nothing Then poBtn.Image.Dispose()
         If Trim(gRocket.title) = "" Then
             Dim uBmp As System.Drawing.Bitmap
-            uBmp = New System.Drawing.Bitmap(Image.FromFile(sImg), CInt(w * 0.98), CInt(h * 0.98))
+            uBmp = New System.Drawing.Bitmap(uImg, CInt(w * 0.98), CInt(h * 0.98))
             poBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleCenter
             poBtn.Image = uBmp
         Else
             Dim uBmp As System.Drawing.Bitmap
-            uBmp = New System.Drawing.Bitmap(Image.FromFile(sImg), CInt(Int(w * gIni.iconRatio / 100)), CInt(Int(h * gIni.iconRatio / 100)))
+            uBmp = New System.Drawing.Bitmap(uImg, CInt(Int(w * gIni.iconRatio / 100)), CInt(Int(h * gIni.iconRatio / 100)))
             poBtn.Image = uBmp
             poBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         End If
+        uImg.Dispose()
 
     End Sub
 
@@ -432,7 +437,7 @@ Public Class FrmMain
         If Mid(psImg, 1, 1) = "?" Then
             sImg = Mid(gIni.current_vol, 1, 1) + Mid(psImg, 2)
         Else
-            sImg = gRocket.img
+            sImg = psImg
         End If
 
         If System.IO.File.Exists(sImg) = False Then Exit Sub
@@ -440,7 +445,6 @@ Public Class FrmMain
         uImg = New System.Drawing.Bitmap(sImg)
         w = uImg.Width
         h = uImg.Height
-        uImg.Dispose()
         If w = h Then
             w = piH
             h = piH
@@ -463,7 +467,8 @@ Public Class FrmMain
         End If
 
         Dim uBmp As System.Drawing.Bitmap
-        uBmp = New System.Drawing.Bitmap(Image.FromFile(sImg), w, h)
+        uBmp = New System.Drawing.Bitmap(uImg, w, h)
+        uImg.Dispose()
 
         poImg = uBmp
 
@@ -520,6 +525,7 @@ Public Class FrmMain
         Me.Controls.AddRange(objBtnRocket)
 
         sbBottonResize()
+        Me.ResumeLayout(False)
 
     End Sub
 
@@ -535,7 +541,7 @@ Public Class FrmMain
         Dim pointHight As Integer
         Dim pointWigth As Integer
         Dim objBtnCurrent As Button
-        If giBtnRowCount = 0 Then Exit Sub
+        If giBtnCount = 0 Then Exit Sub
 
         rowCount = giBtnRowCount
         colCount = CInt(giBtnCount / rowCount)

@@ -72,7 +72,8 @@ Public Class FrmRocketSet
         Dim MyFiles As String() = CType(e.Data.GetData(DataFormats.FileDrop, False), String()) '/ Get the dropped file names
 
         If Path.GetExtension(MyFiles(0)) <> "" AndAlso ".ico.jpg.gif.jpeg.png.bmp".IndexOf(Path.GetExtension(MyFiles(0)).ToLower) >= 0 Then
-            ' Image.FromFile keeps the file open while the image is held.
+            ' Image.FromFile keeps the file open while the image is held, so the previous one is released.
+            If picIcon.Image IsNot Nothing Then picIcon.Image.Dispose()
             picIcon.Image = Image.FromFile(MyFiles(0))
             Me.lblIconName.Text = MyFiles(0)
 
@@ -92,6 +93,7 @@ Public Class FrmRocketSet
 
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
         Me.TxtTitle.Text = ""
+        If picIcon.Image IsNot Nothing Then picIcon.Image.Dispose()
         picIcon.Image = Nothing
         Me.lblIconName.Text = ""
 

@@ -6,12 +6,13 @@ Module common
     Public Sub csb_SetSmallIcon(ByVal psIcon As String, ByVal piSize As Integer, ByRef poImg As Image)
         Dim g As Graphics
         Dim oDoc As New System.Drawing.Bitmap(psIcon)
-        Dim oCanvas As PictureBox = Nothing
-        g = oCanvas.CreateGraphics()
+        Dim oCanvas As New System.Drawing.Bitmap(piSize, piSize)
+        g = Graphics.FromImage(oCanvas)
         Dim oBit As New System.Drawing.Bitmap(oDoc, piSize, piSize)
         g.DrawImage(oBit, 0, 0)
-        poImg = oCanvas.Image
+        poImg = oCanvas
         g.Dispose()
         oBit.Dispose()
+        oDoc.Dispose()
     End Sub
 End Module

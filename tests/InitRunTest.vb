@@ -3,8 +3,8 @@ Public Class InitRunTest
     Public Sub SaveRebuildsTheGridSetsTheTitleBarAndWritesInitAndCancelChangesNothing()
         Ui.Run(Sub()
                    Dim dir = Ui.NewFolder()
-                   Dim boot = Ui.Script(dir, "boot.bat"), rocket = Ui.Script(dir, "rocket.sh")
-                   Dim f = Ui.Start(Ui.IniText("[Load]", "row=1", "col=1", "[Rocket1]", "prog=" & rocket))
+                   Dim boot = Ui.Script(dir, "boot.bat"), rocket = Ui.Script(dir, "rocket.sh"), old = Ui.Script(dir, "old.sh")
+                   Dim f = Ui.Start(Ui.IniText("[Load]", "row=1", "col=1", "[Rocket1]", "prog=" & rocket, "[Init]", "prog0=" & old, "prog1=" & old))
                    Dim shown As String = Nothing
                    Ui.Answer(Of FrmInitRun)(Sub(d)
                                                 shown = d.TxtRow.Text & "x" & d.TxtCol.Text & " " & d.chkTitle.Checked
@@ -20,7 +20,7 @@ Public Class InitRunTest
                    Assert.False(f.ControlBox)
                    Assert.Equal("", f.Text)
                    Dim saved = Ui.Ini()
-                   Assert.Contains("[Init]" & vbLf & "prog0=" & boot & vbLf, saved)
+                   Assert.Contains("[Init]" & vbLf & "prog0=" & boot & vbLf & "prog1=" & vbLf, saved)
                    Ui.Buttons(f)(0).PerformClick()
                    Assert.Equal(1, Ui.Runs(rocket))
 

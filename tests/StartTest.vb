@@ -50,6 +50,9 @@ Public Class StartTest
                    Assert.True(b(2).Left > b(0).Left)
                    Assert.Equal("B", b(1).Text)
                    Assert.Equal("C", b(2).Text)
+                   Dim none = Ui.Start(Ui.IniText("[Load]", "row=2", "col=0"))
+                   Assert.True(none.Visible)
+                   Assert.Empty(Ui.Buttons(none))
                End Sub)
     End Sub
 
@@ -60,11 +63,19 @@ Public Class StartTest
                    Using bmp As New Bitmap(64, 32)
                        bmp.Save(icon)
                    End Using
-                   Dim b = Ui.Buttons(Ui.Start(Ui.IniText("[Load]", "row=1", "col=2", "icon_ratio=50",
-                                                          "[Rocket1]", "img=" & icon, "[Rocket2]", "title=T", "img=" & icon)))
+                   Dim f = Ui.Start(Ui.IniText("[Load]", "row=1", "col=2", "icon_ratio=50",
+                                               "[Rocket1]", "img=" & icon, "[Rocket2]", "title=T", "img=" & icon))
+                   Dim b = Ui.Buttons(f)
                    Dim h = b(0).Height, half = CInt(32 * (h / 64))
                    Assert.Equal(New Size(CInt(h * 0.98), CInt(half * 0.98)), b(0).Image.Size)
                    Assert.Equal(New Size(h \ 2, half \ 2), b(1).Image.Size)
+                   Dim before = b(0).Image
+                   f.Height += 20
+                   Assert.Throws(Of ArgumentException)(Function() before.Width)
+
+                   Dim small As Image = Nothing
+                   csb_SetSmallIcon(icon, 16, small)
+                   Assert.Equal(New Size(16, 16), small.Size)
                End Sub)
     End Sub
 End Class

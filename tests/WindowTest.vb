@@ -63,11 +63,14 @@ Public Class WindowTest
                        holder.Start()
                        taken.Wait()
                        Dim box = Ui.Message()
-                       Dim f = Ui.Start(Ui.IniText("[Load]", "row=1", "col=1"))
+                       Dim startup = Ui.Script(Ui.NewFolder(), "startup.sh")
+                       Dim f = Ui.Start(Ui.IniText("[Load]", "row=1", "col=1", "[Init]", "prog0=" & startup))
                        release.Set()
                        holder.Join()
                        Assert.Equal("すでに実行済みです", box())
                        Assert.False(f.Visible)
+                       Assert.Empty(Ui.Buttons(f))
+                       Assert.Equal(0, Ui.Runs(startup))
                    End Using
                End Sub)
     End Sub
