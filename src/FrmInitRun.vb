@@ -44,7 +44,7 @@ Public Class FrmInitRun
             Return
         End If
         ' For example, 5 rows by 5 columns gives 25 and passes, but 6 by 5 gives 30.
-        If Val(TxtRow.Text) * Val(TxtCol.Text) > 25 Then
+        If Val(TxtRow.Text) * Val(TxtCol.Text) > FrmMain.gc_MaxCount Then
             MessageBox.Show("ロケット総数が(1-5)を超えています。再度入力してください。", "チェック")
             Return
         End If

@@ -222,7 +222,7 @@ Public Class FrmMain
             ' A leading "?" stands for the launcher's own drive. The first two characters are
             ' dropped and current_vol is put in front, so "?:\Tools\a.exe" run from E: becomes
             ' "E:\Tools\a.exe".
-            If Mid(CStr(psProg), 1, 1) = "?" Then
+            If Mid(CStr(psProg), 1, 1) = gc_MyDrive Then
                 sExec = gIni.current_vol + Mid(CStr(psProg), 3)
             Else
                 sExec = CStr(psProg)
@@ -279,7 +279,7 @@ Public Class FrmMain
         ' letter, so "E:\icons\a.png" becomes "?:\icons\a.png" and still resolves when the drive
         ' gets another letter.
         If Mid(gIni.current_vol, 1, 1) = Mid(gRocket.img, 1, 1) Then
-            ret = WritePrivateProfileString("Rocket" + CStr(pi), "img", "?" + Mid(gRocket.img, 2), gIni.current_dir + "\" + gc_inifile)
+            ret = WritePrivateProfileString("Rocket" + CStr(pi), "img", gc_MyDrive + Mid(gRocket.img, 2), gIni.current_dir + "\" + gc_inifile)
         Else
             ret = WritePrivateProfileString("Rocket" + CStr(pi), "img", gRocket.img, gIni.current_dir + "\" + gc_inifile)
         End If
@@ -372,7 +372,7 @@ Public Class FrmMain
 
         ' Expands a "?" path by putting the drive letter back in front of the rest, the reverse of
         ' the write in sbRocketWrite.
-        If Mid(gRocket.img, 1, 1) = "?" Then
+        If Mid(gRocket.img, 1, 1) = gc_MyDrive Then
             sImg = Mid(gIni.current_vol, 1, 1) + Mid(gRocket.img, 2)
         Else
             sImg = gRocket.img
@@ -434,7 +434,7 @@ Public Class FrmMain
         Dim h As Integer
         Dim sImg As String
         If Trim(psImg) = "" Then Exit Sub
-        If Mid(psImg, 1, 1) = "?" Then
+        If Mid(psImg, 1, 1) = gc_MyDrive Then
             sImg = Mid(gIni.current_vol, 1, 1) + Mid(psImg, 2)
         Else
             sImg = psImg
@@ -478,7 +478,7 @@ Public Class FrmMain
         If psImg = "" Then Exit Sub
         Dim sBtn As String
         Dim myImg As PictureBox
-        If Mid(psImg, 1, 1) = "?" Then
+        If Mid(psImg, 1, 1) = gc_MyDrive Then
             sBtn = Mid(gIni.current_vol, 1, 1) + Mid(psImg, 2)
         Else
             sBtn = psImg

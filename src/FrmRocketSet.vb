@@ -17,7 +17,7 @@ Public Class FrmRocketSet
         ' Only the first dropped file is used; any others are ignored.
         Dim MyFiles As String() = CType(e.Data.GetData(DataFormats.FileDrop, False), String()) '/ Get the dropped file names
 
-        If Path.GetExtension(MyFiles(0)) <> "" AndAlso ".exe.bat".IndexOf(Path.GetExtension(MyFiles(0)).ToLower) >= 0 Then
+        If Path.GetExtension(MyFiles(0)) <> "" AndAlso FrmMain.gc_recext.IndexOf(Path.GetExtension(MyFiles(0)).ToLower) >= 0 Then
             Dim mycurrent As String
             mycurrent = System.IO.Directory.GetCurrentDirectory()
 
@@ -27,7 +27,7 @@ Public Class FrmRocketSet
             ' "E:\Apps\run.exe" run from "E:\Launcher" is stored as "?:\Apps\run.exe".
             If MyFiles(0).Substring(0, 2) = mycurrent.Substring(0, 2) Then
                 mycurrent = MyFiles(0).Substring(1) '/ ディレクトリ部分を取得
-                lstExec.Items.Add("?" & mycurrent)
+                lstExec.Items.Add(gc_MyDrive & mycurrent)
             Else
                 lstExec.Items.Add(MyFiles(0))
             End If
