@@ -194,7 +194,6 @@ Public Class FrmMain
         Dim ret As Integer
         Dim i As Integer
         Dim s As String
-        Dim strRet As New System.Text.StringBuilder(255)
 
         ' An empty entry after the last one ends the reading loops, so entries left from a longer
         ' list are not run; an empty list is stored as an empty prog0.
@@ -209,23 +208,23 @@ Public Class FrmMain
         End If
     End Sub
 
-    Private Sub sbShell(ByVal psProg As Object)
+    Private Sub sbShell(ByVal psProg As String)
         Dim result As Integer
         Dim sExec As String
         Dim s As String
 
         Try
-            If Trim(CStr(psProg)) = "" Then
+            If Trim(psProg) = "" Then
                 Exit Sub
             End If
 
             ' A leading "?" stands for the launcher's own drive. The first two characters are
             ' dropped and current_vol is put in front, so "?:\Tools\a.exe" run from E: becomes
             ' "E:\Tools\a.exe".
-            If Mid(CStr(psProg), 1, 1) = gc_MyDrive Then
-                sExec = gIni.current_vol + Mid(CStr(psProg), 3)
+            If Mid(psProg, 1, 1) = gc_MyDrive Then
+                sExec = gIni.current_vol + Mid(psProg, 3)
             Else
-                sExec = CStr(psProg)
+                sExec = psProg
             End If
 
             s = IO.Path.GetDirectoryName(sExec)
@@ -286,7 +285,6 @@ Public Class FrmMain
     End Sub
 
     Private Sub FrmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim myNotifyIcon As NotifyIcon
         ' A second instance cannot take ownership of the named mutex; WaitOne(0) tests this
         ' without blocking. The mutex is kept in a field so it stays referenced while the form
         ' lives.
@@ -320,8 +318,7 @@ Public Class FrmMain
         End With
 
         'トレイタスクにアイコンを表示する
-        myNotifyIcon = NotifyIcon1
-        With myNotifyIcon
+        With NotifyIcon1
             .Icon = Me.Icon
             .Text = gc_TitleText
             .ContextMenu = TrayShortCut
@@ -532,7 +529,6 @@ Public Class FrmMain
     Public Sub sbBottonResize()
         Dim col As Integer
         Dim row As Integer
-        Dim ret As Integer
         Dim id As Integer
         Dim rowCount As Integer
         Dim colCount As Integer
@@ -540,7 +536,6 @@ Public Class FrmMain
         Dim sizeWigth As Integer
         Dim pointHight As Integer
         Dim pointWigth As Integer
-        Dim objBtnCurrent As Button
         If giBtnCount = 0 Then Exit Sub
 
         rowCount = giBtnRowCount
@@ -566,11 +561,9 @@ Public Class FrmMain
                 ' first. The image is rebuilt on every resize because its size follows the button
                 ' height.
                 sbRocketLoad(id + 1)
-                objBtnCurrent = objBtnRocket(id)
-                objBtnCurrent.Size = New System.Drawing.Size(sizeWigth, sizeHight)
-                objBtnCurrent.Location = New System.Drawing.Point(pointWigth, pointHight)
+                objBtnRocket(id).Size = New System.Drawing.Size(sizeWigth, sizeHight)
+                objBtnRocket(id).Location = New System.Drawing.Point(pointWigth, pointHight)
                 sbBtnImgSet(objBtnRocket(id))
-                objBtnCurrent = Nothing
                 If objBtnRocket.Length < id Then
                     Exit For
                 End If
@@ -602,8 +595,6 @@ Public Class FrmMain
         End If
     End Sub
     Private Sub objBtnRocket_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
-        Dim menuPoint As Point
-
         ' This handler also receives the form's own MouseDown through Handles, so senders other
         ' than buttons are ignored.
         If sender.GetType.Name <> "Button" Then Exit Sub
@@ -611,8 +602,7 @@ Public Class FrmMain
             ' The button's Name holds its 0-based index. It is kept in giButtonPos for
             ' MnuRocketSet_Click, and the menu opens at the button's top-left corner in form
             ' coordinates.
-            giButtonPos = CInt(Int(CType(sender, Button).Name))
-            menuPoint = New Point(objBtnRocket(giButtonPos).Location.X - 10, objBtnRocket(giButtonPos).Location.Y)
+            giButtonPos = CInt(CType(sender, Button).Name)
             Me.MainShortCut.Show(Me, objBtnRocket(giButtonPos).Location)
         End If
 
@@ -751,7 +741,7 @@ Public Class FrmMain
             Else
                 gRocket.prog = ""
             End If
-            gRocket.img = CStr(frmRocket.lblIconName.Text)
+            gRocket.img = frmRocket.lblIconName.Text
             sbRocketWrite(giButtonPos + 1)
             objBtnRocket(giButtonPos).Text = gRocket.title
             If gRocket.img <> "" Then

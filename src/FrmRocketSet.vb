@@ -49,7 +49,7 @@ Public Class FrmRocketSet
             Return
         End If
 
-        gOk = True 'True
+        gOk = True
         Me.Visible = False
     End Sub
 
@@ -99,7 +99,7 @@ Public Class FrmRocketSet
 
         Me.lstExec.Items.Clear()
         ' Clearing counts as a confirmed result, so the caller gets the emptied fields.
-        gOk = True 'True
+        gOk = True
         Me.Visible = False
     End Sub
 
