@@ -54,7 +54,7 @@ Public Class FrmInitRun
 
     End Sub
 
-    Private Sub ListBox1_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstInit.DragEnter
+    Private Sub lstInit_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstInit.DragEnter
 
         If e.Data.GetDataPresent(DataFormats.FileDrop) = True Then
             e.Effect = DragDropEffects.Copy
@@ -63,7 +63,7 @@ Public Class FrmInitRun
         End If
     End Sub
 
-    Private Sub ListBox1_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstInit.DragDrop
+    Private Sub lstInit_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstInit.DragDrop
         Dim filePath() As String
         Dim sCur As String, sRoot As String
         filePath = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
